@@ -14,7 +14,7 @@ Public Class Form1
     Public Const WM_SYSCOMMAND As Int32 = &H112
     Public Const MF_SEPERATOR As Long = &H800&
     Private Declare Function GetSystemMenu Lib "user32" (ByVal hwnd As Integer, ByVal bRevert As Boolean) As Integer
-    Private Declare Function AppendMenu Lib "user32" Alias "AppendMenuA" (ByVal hMenu As Integer, ByVal wFlags As Integer, ByVal wIDNewItem As Integer, ByVal lpNewItem As String) As Integer
+    Private Declare Function AppendMenu Lib "user32" Alias "AppendMenuA" (ByVal hMenu As Integer, ByVal wFlags As Integer, ByVal wIDNewItem As Integer, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpNewItem As String) As Integer
     Public name, base, src, args As String
     Private WithEvents fileDownloader As WebClient
     Dim rtmpdump As String
