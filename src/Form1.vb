@@ -273,7 +273,7 @@ Public Class Form1
     Private Function HMS(ByVal mSec) As String
         Dim xTime = mSec / 1000 / 60
         Dim xH = Int(xTime).ToString
-        Dim xM = Int((xTime - Int(xTime)) * 60).ToString.PadLeft(2, "0")
+        Dim xM = Int(mSec / 1000 Mod 60).ToString.PadLeft(2, "0")
         Return vbCrLf + "Duration: " + xH + ":" + xM
     End Function
 
@@ -292,6 +292,11 @@ Public Class Form1
     Private Function SaveFILE(ByVal contents As String, ByVal FullPath As String) As Boolean
 
         SaveFILE = False
+        Try
+            File.WriteAllText(FullPath, contents)
+            SaveFILE = True
+        Catch
+        End Try
 
     End Function
     Private Sub InitiateDownload(ByVal remoteUrl As String, ByVal localFilePath As String)
