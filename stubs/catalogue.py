@@ -24,7 +24,7 @@ def write(path, data):
 
 
 def bitmap(shade):
-    width, height = 8, 6
+    width, height = 40, 24
     pixels = bytes([shade, 64, 255 - shade]) * width * height
     header = struct.pack("<IiiHHIIiiII", 40, width, height, 1, 24, 0, len(pixels), 0, 0, 0, 0)
     return b"BM" + struct.pack("<IHHI", 14 + len(header) + len(pixels), 0, 0, 14 + len(header)) + header + pixels
