@@ -93,7 +93,13 @@ Public Class Form1Tests
         Using program As New ProgramRun()
             program.SelectEpisode("Birds of the Bay")
             program.Form.BeginInvoke(New MethodInvoker(Sub() program.Form.Button4.PerformClick()))
-            Assert.StartsWith("Your download has stopped part way through" & vbCrLf & "with an ExitCode of 1", ProgramRun.AnswerMessageBox())
+            ProgramRun.WaitFor(Function() Application.OpenForms.Count > 1)
+            ' Mono's message box form keeps its text in this field.
+            Dim box = Application.OpenForms(1)
+            Assert.StartsWith("Your download has stopped part way through" & vbCrLf & "with an ExitCode of 1",
+                              box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box))
+            Process.Start("xdotool", "key Return").WaitForExit()
+            ProgramRun.WaitFor(Function() Application.OpenForms.Count = 1)
         End Using
     End Sub
 

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Runs zenbeRex in the test process as its own Sub Main does, on a UI thread of its own: My.Application
+''' Runs zenbeRex in the test process as its own Sub Main does, on a UI thread: My.Application
 ''' creates Form1 and shows it, and the form is handed over once the start has finished.
 ''' </summary>
 Public Class ProgramRun
@@ -49,19 +49,6 @@ Public Class ProgramRun
 
     Public Function Titles() As String()
         Return Read(Function() Form.ListBox3.Items.Cast(Of String).ToArray())
-    End Function
-
-    ''' <summary>
-    ''' Waits for the message box that blocks Form1, answers it with the Return key as a user would,
-    ''' and gives back its text (kept in a field of Mono's message box form).
-    ''' </summary>
-    Public Shared Function AnswerMessageBox() As String
-        WaitFor(Function() Application.OpenForms.Count > 1)
-        Dim box = Application.OpenForms(1)
-        Dim text = box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)
-        Process.Start("xdotool", "key Return").WaitForExit()
-        WaitFor(Function() Application.OpenForms.Count = 1)
-        Return text
     End Function
 
     Public Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
