@@ -65,11 +65,14 @@ Public Class Form1
     End Sub
 
     Private Sub ListBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox3.SelectedIndexChanged
+        ' Emptying the list for a sort clears the selection, reported as index -1.
+        If ListBox3.SelectedIndex = -1 Then Exit Sub
 
         TextBox1.Text = pNode(ListBox3.SelectedIndex).InnerXml + " - " + dNode(ListBox3.SelectedIndex).InnerXml + HMS(lNode(ListBox3.SelectedIndex).InnerXml)
 
         Dim txtStream As MemoryStream
         Dim wcClient As New WebClient
+        Dim oldImage = PictureBox1.Image
         Try
             ' If the thumbnail fails to download or decode, the picture stays empty.
             txtStream = New MemoryStream(wcClient.DownloadData(sNode(ListBox3.SelectedIndex).InnerXml))
@@ -77,6 +80,8 @@ Public Class Form1
         Catch ex As Exception
             PictureBox1.Image = Nothing
         End Try
+        wcClient.Dispose()
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
         ' Characters that are invalid in file names become "-" so the title can be used as the
         ' output file name.
@@ -105,6 +110,8 @@ Public Class Form1
     End Sub
 
     Private Sub Buttons_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button4.Click, Button3.Click, Button2.Click
+        ' Nothing is fetched until an episode has been selected.
+        If srcNode Is Nothing Then Exit Sub
         ' The choice is made on the button caption, so renaming a caption in the designer stops it
         ' from setting src.
         Select Case sender.Text
@@ -130,9 +137,9 @@ Public Class Form1
         Try
             InitiateDownload(base + src, name + ".flv")
         Catch ex__1 As HttpListenerException
-            System.Diagnostics.Debug.WriteLine("Error 1 accessing site. " + ex__1.Message)
+            MessageBox.Show("Error 1 accessing site. " + ex__1.Message)
         Catch ex__2 As Exception
-            System.Diagnostics.Debug.WriteLine("Error 2 accessing site. " + ex__2.Message)
+            MessageBox.Show("Error 2 accessing site. " + ex__2.Message)
 
         End Try
     End Sub
@@ -170,6 +177,7 @@ Public Class Form1
         If myProcess.ExitCode > 0 Then
             MsgBox("Your download has stopped part way through" + vbCrLf + "with an ExitCode of " & myProcess.ExitCode & vbCrLf + vbCrLf + "Press Fetch again to resume download.")
         End If
+        myProcess.Dispose()
 
     End Sub
 
@@ -307,7 +315,7 @@ Public Class Form1
         End If
 
         ' A second fetch while a download is running makes the busy WebClient throw. Fetch_HTTP
-        ' only writes that to debug output.
+        ' shows that in a message box.
         fileDownloader.DownloadFileAsync(New Uri(remoteUrl), localFilePath)
 
     End Sub
@@ -317,6 +325,9 @@ Public Class Form1
     End Sub
     Private Sub fileDownloader_DownloadFileCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs) Handles fileDownloader.DownloadFileCompleted
         DownloadProgressBar.Value = 0
+        If e.Error IsNot Nothing Then
+            MsgBox("Your download has stopped part way through" + vbCrLf + e.Error.Message)
+        End If
     End Sub
     Private Sub Form1_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed
         If fileDownloader IsNot Nothing Then

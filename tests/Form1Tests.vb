@@ -17,6 +17,9 @@ Public Class Form1Tests
             program.SelectEpisode("Cooking Pasta")
             Assert.Equal("Channel 94, 2010-05-10 - Episode 103 in full." & vbCrLf & "Duration: 1:35", program.Read(Function() program.Form.TextBox1.Text))
             Assert.Equal(40, program.Read(Function() program.Form.PictureBox1.Image.Width))
+            ' A cleared selection, as when a sort empties the list, is reported as index -1.
+            program.Run(Sub() program.Form.ListBox3.ClearSelected())
+            Assert.StartsWith("Channel 94, 2010-05-10", program.Read(Function() program.Form.TextBox1.Text))
         End Using
         Assert.Contains("<meta base=""rtmp://127.0.0.1/vod/"" />", File.ReadAllText("103.XML"))
     End Sub
@@ -25,6 +28,8 @@ Public Class Form1Tests
     Public Sub FetchOverHttpDownloadsTheChosenBitrateAndResetsTheBar()
         File.Delete("News- Morning Edition.flv")
         Using program As New ProgramRun()
+            program.Run(Sub() program.Form.Button3.PerformClick())
+            Assert.False(File.Exists("News- Morning Edition.flv"))
             program.SelectEpisode("News- Morning Edition")
             program.Run(Sub() program.Form.Button3.PerformClick())
             ProgramRun.WaitFor(Function() File.Exists("News- Morning Edition.flv") AndAlso New FileInfo("News- Morning Edition.flv").Length = 20868)
