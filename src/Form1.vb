@@ -136,10 +136,10 @@ Public Class Form1
     Private Sub Fetch_HTTP()
         Try
             InitiateDownload(base + src, name + ".flv")
-        Catch ex__1 As HttpListenerException
-            MessageBox.Show("Error 1 accessing site. " + ex__1.Message)
-        Catch ex__2 As Exception
-            MessageBox.Show("Error 2 accessing site. " + ex__2.Message)
+        Catch ex As HttpListenerException
+            MessageBox.Show("Error 1 accessing site. " + ex.Message)
+        Catch ex As Exception
+            MessageBox.Show("Error 2 accessing site. " + ex.Message)
 
         End Try
     End Sub
@@ -187,7 +187,7 @@ Public Class Form1
         For j = tNode.Count - 2 To 0 Step -1
             For i = 0 To j
                 If UCase(tNode(i).InnerXml) > UCase(tNode(i + 1).InnerXml) Then
-                    Dim temp As Object = tNode(i + 1).InnerXml
+                    Dim temp As String = tNode(i + 1).InnerXml
                     tNode(i + 1).InnerXml = tNode(i).InnerXml
                     tNode(i).InnerXml = temp
                     System.Diagnostics.Debug.WriteLine("[" & temp & "]")
@@ -234,7 +234,7 @@ Public Class Form1
                 ' Dates are compared as text, not parsed, so the order follows the characters of
                 ' the date string.
                 If UCase(eNode(i).InnerXml) > UCase(eNode(i + 1).InnerXml) Then
-                    Dim temp As Object = tNode(i + 1).InnerXml
+                    Dim temp As String = tNode(i + 1).InnerXml
                     tNode(i + 1).InnerXml = tNode(i).InnerXml
                     tNode(i).InnerXml = temp
                     System.Diagnostics.Debug.WriteLine("[" & temp & "]")
@@ -288,8 +288,7 @@ Public Class Form1
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         MyBase.WndProc(m)
         If m.Msg = WM_SYSCOMMAND Then
-            Dim number As IntPtr = m.WParam
-            Select Case number.ToInt32()
+            Select Case m.WParam.ToInt32()
                 Case 1000
                     ' "." opens the current working directory.
                     System.Diagnostics.Process.Start("explorer.exe", ".")
@@ -362,7 +361,7 @@ Public Class Form1
 
     Private Function Exists(ByVal MyFilePath As String) As Boolean
         Dim myFile As New FileInfo(MyFilePath)
-        Return myFile.Exists And CLng(True)
+        Return myFile.Exists
 
     End Function
 
