@@ -21,9 +21,9 @@ Public Class Form1
 
     Private Sub Form1_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
         ' Menu item 1000 added here is handled in WndProc.
-        Dim gethwnd As Int32 = GetSystemMenu(Me.Handle.ToInt32, False)
-        AppendMenu(gethwnd, MF_SEPERATOR, 0, Nothing)
-        AppendMenu(gethwnd, 0, 1000, "Open File Location")
+        Dim systemMenu As Int32 = GetSystemMenu(Me.Handle.ToInt32, False)
+        AppendMenu(systemMenu, MF_SEPERATOR, 0, Nothing)
+        AppendMenu(systemMenu, 0, 1000, "Open File Location")
         Me.Text = "zenbeRex 20100625"
         ListBox3.Items.Add("Initialising zenbeRex")
         ' The status line is painted before the blocking catalogue download.
@@ -70,13 +70,13 @@ Public Class Form1
 
         TextBox1.Text = pNode(ListBox3.SelectedIndex).InnerXml + " - " + dNode(ListBox3.SelectedIndex).InnerXml + HMS(lNode(ListBox3.SelectedIndex).InnerXml)
 
-        Dim txtStream As MemoryStream
+        Dim thumbnailStream As MemoryStream
         Dim wcClient As New WebClient
         Dim oldImage = PictureBox1.Image
         Try
             ' If the thumbnail fails to download or decode, the picture stays empty.
-            txtStream = New MemoryStream(wcClient.DownloadData(sNode(ListBox3.SelectedIndex).InnerXml))
-            PictureBox1.Image = Bitmap.FromStream(txtStream)
+            thumbnailStream = New MemoryStream(wcClient.DownloadData(sNode(ListBox3.SelectedIndex).InnerXml))
+            PictureBox1.Image = Bitmap.FromStream(thumbnailStream)
         Catch ex As Exception
             PictureBox1.Image = Nothing
         End Try
@@ -275,14 +275,12 @@ Public Class Form1
 
 
     ''' <summary>
-    ''' xTime is in minutes, so the result is minutes:seconds. For example, 1530000 ms gives 25.5
-    ''' minutes, shown as "25:30".
+    ''' The result is minutes:seconds. For example, 1530000 ms is 25.5 minutes, shown as "25:30".
     ''' </summary>
     Private Function HMS(ByVal mSec) As String
-        Dim xTime = mSec / 1000 / 60
-        Dim xH = Int(xTime).ToString
-        Dim xM = Int(mSec / 1000 Mod 60).ToString.PadLeft(2, "0")
-        Return vbCrLf + "Duration: " + xH + ":" + xM
+        Dim minutes = Int(mSec / 1000 / 60).ToString
+        Dim seconds = Int(mSec / 1000 Mod 60).ToString.PadLeft(2, "0")
+        Return vbCrLf + "Duration: " + minutes + ":" + seconds
     End Function
 
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
