@@ -84,7 +84,7 @@ Public Class Form1Tests
         Using program As New ProgramRun()
             Environment.CurrentDirectory = folder
             Try
-                program.Run(Sub() GetType(zenbeRex.Form1).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(program.Form, New Object() {Message.Create(program.Form.Handle, &H112, New IntPtr(1000), IntPtr.Zero)}))
+                program.Run(Sub() GetType(zenbeRex.Form1).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(program.Form, New Object() {Message.Create(program.Form.Handle, zenbeRex.Form1.WM_SYSCOMMAND, New IntPtr(1000), IntPtr.Zero)}))
                 ProgramRun.WaitFor(Function() File.Exists(Path.Combine(folder, "seen")))
             Finally
                 Environment.CurrentDirectory = testFolder
